@@ -13,6 +13,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class shortledger_aspx
         Inherits Global.ShortLedger
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
         Private Shared __stringResource As Object
@@ -669,7 +670,7 @@ Namespace ASP
         Private Function __BuildControl__control44() As BoundField
             Dim field As New BoundField()
             field.DataField = "Cheque No"
-            field.HeaderText = "Chqeque No"
+            field.HeaderText = "Cheque No"
             __BuildControl__control45(field.HeaderStyle)
             __BuildControl__control46(field.ItemStyle)
             Return field

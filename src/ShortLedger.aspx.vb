@@ -56,6 +56,7 @@ Public Class ShortLedger
             Response.Cache.SetAllowResponseInBrowserHistory(False)
             Me.checked_changed()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -133,6 +134,7 @@ Public Class ShortLedger
             Dim dt As DataTable = dv.ToTable()
             Me.ViewState("dtAccDetails") = dt
             dsLedger = shortledgProxy.GetLedger(CInt(uxOrgElementIdHidden.Value), CInt(uxAccountIdHidden.Value), uxFromDate.Text, uxToDate.Text)
+            shortledgProxy.Close()
 
             If (dsLedger.Tables.Count.Equals(0)) = False Then
                 Me.ViewState("Ledger") = dsLedger
@@ -154,6 +156,7 @@ Public Class ShortLedger
             End If
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
 
 
@@ -181,6 +184,7 @@ Public Class ShortLedger
     Sub BindAccountGrid()
         Dim proxyAuth As New MelleLio.WsHelpDesk.Proxy.AuthenticationClient
         Dim ds As DataSet = proxyAuth.GetHdAccountsAndMenus(Pelravia.Bank.SessionHelper.User.UserId, CInt(Session("ParentLoginId")))
+        proxyAuth.Close()
         uxaccountdetailsGV.DataSource = ds.Tables("Account")
         uxaccountdetailsGV.DataBind()
         Dim rdoButton As RadioButton = CType(uxaccountdetailsGV.Rows(0).Cells(0).FindControl("uxselectrdo"), RadioButton)
@@ -191,6 +195,7 @@ Public Class ShortLedger
         uxShortLedgerGrid.PageIndex = e.NewPageIndex
         uxShortLedgerGrid.DataSource = ViewState("Ledger")
         uxShortLedgerGrid.DataBind()
+        uxExport.Visible = uxStatementExportFormat.SelectedValue = 4 Or uxStatementExportFormat.SelectedValue = 5
     End Sub
 
     Public Sub checked_changed()
@@ -234,6 +239,7 @@ Public Class ShortLedger
                 Dim proxyClient As New MelleLio.WsHelpDesk.Proxy.ClientClient
 
                 dsAddress = proxyClient.GetClientAddress(CInt(uxOrgElementIdHidden.Value), Me.ViewState("AccountId"))
+                proxyClient.Close()
 
                 .ReportParameter.Clear()
                 .ReportSource = New ReportDocument()
@@ -264,30 +270,30 @@ Public Class ShortLedger
 
                 If Not dsAddress Is Nothing Then
                     If dsAddress.Tables(0).Rows.Count > 0 Then
-                        If Not String.IsNullOrEmpty(dsAddress.Tables(0).Rows(0)("Address")) Then
+                        If Not String.IsNullOrEmpty(dsAddress.Tables(0).Rows(0)("Address").ToString()) Then
                             .ReportParameter.Add("@Address", dsAddress.Tables(0).Rows(0)("Address").ToString())
                         Else
                             .ReportParameter.Add("@Address", String.Empty)
                         End If
-                        If Not String.IsNullOrEmpty(dsAddress.Tables(0).Rows(0)("TelephoneNumber")) Then
+                        If Not String.IsNullOrEmpty(dsAddress.Tables(0).Rows(0)("TelephoneNumber").ToString()) Then
                             .ReportParameter.Add("@telno", dsAddress.Tables(0).Rows(0)("TelephoneNumber").ToString())
                         Else
                             .ReportParameter.Add("@telno", String.Empty)
                         End If
-                        If Not String.IsNullOrEmpty(dsAddress.Tables(0).Rows(0)("accountStatusCode")) Then
+                        If Not String.IsNullOrEmpty(dsAddress.Tables(0).Rows(0)("accountStatusCode").ToString()) Then
                             .ReportParameter.Add("AccountStatus", dsAddress.Tables(0).Rows(0)("accountStatusCode").ToString())
                         Else
                             .ReportParameter.Add("AccountStatus", String.Empty)
 
                         End If
-                        If Not String.IsNullOrEmpty(dsAddress.Tables(0).Rows(0)("CurrencyCode")) Then
+                        If Not String.IsNullOrEmpty(dsAddress.Tables(0).Rows(0)("CurrencyCode").ToString()) Then
                             .ReportParameter.Add("CurrCode", dsAddress.Tables(0).Rows(0)("CurrencyCode").ToString())
                         Else
                             .ReportParameter.Add("CurrCode", String.Empty)
 
                         End If
 
-                        If Not String.IsNullOrEmpty(dsAddress.Tables(0).Rows(0)("CurrencyDescription")) Then
+                        If Not String.IsNullOrEmpty(dsAddress.Tables(0).Rows(0)("CurrencyDescription").ToString()) Then
                             .ReportParameter.Add("CurrDesc", dsAddress.Tables(0).Rows(0)("CurrencyDescription").ToString())
                         Else
                             .ReportParameter.Add("CurrDesc", String.Empty)
@@ -334,6 +340,7 @@ Public Class ShortLedger
                 Response.Redirect(String.Format("CrystalViewer.aspx?format={0}&exportOption={1}", exportFormat.ToString(), exportOption))
 
             Catch ex As Exception
+                MessageBox.Show(ex.Message)
             Finally
                 Dim count As Integer = 0
             End Try

@@ -21,6 +21,9 @@ Namespace MelleLio.WsHelpDesk.Proxy
             Return result
         End Function
 
+        Public Sub Close()
+        End Sub
+
     End Class
 
     Public Class ClientClient

@@ -39,6 +39,9 @@ Public Class LedgerPageTests
         Assert.Equal(2, Occurrences(other.Html, ">Show Balance<"))
         Assert.Equal("Vikram Das", other.Text("uxNameShortLedger"))
         Assert.DoesNotContain("Anita Rao", other.Html)
+
+        ' A user without accounts is told that the page could not load them.
+        Assert.Contains("alert(""", New Browser(9).Html)
     End Sub
 
     <Fact>
@@ -91,11 +94,17 @@ Public Class LedgerPageTests
         Display(page, "", "2026-11-30")
         Assert.Contains("alert(""Record does not exists."");", page.Html)
         Assert.DoesNotContain("Opening Balance", page.Html)
+
+        ' So is a user without accounts, whose Display fails.
+        Dim none As New Browser(9)
+        Display(none, "2026-11-01", "2026-11-30")
+        Assert.Contains("alert(""", none.Html)
     End Sub
 
     <Fact>
     Public Sub PagingTheLedgerShowsTheNextTenEntries()
         Dim page As New Browser(7)
+        page.PostBack("uxStatementExportFormat", "", "uxStatementExportFormat", "5")
         Display(page, "2026-11-01", "2026-11-30")
         Assert.Contains(">18399.50 Cr<", page.Html)
         page.PostBack("uxShortLedgerGrid", "Page$2")
@@ -103,6 +112,7 @@ Public Class LedgerPageTests
         Assert.DoesNotContain(">18399.50 Cr<", page.Html)
         Assert.Matches(">22-Nov-2026</td><td[^>]*>Interest</td>", page.Html)
         Assert.Contains(">15100.00 Cr<", page.Html)
+        Assert.Equal("Save as PDF", page.Text("uxExport"))
     End Sub
 
     <Fact>
@@ -138,6 +148,14 @@ Public Class LedgerPageTests
         Assert.Equal("application/vnd.ms-excel", debtor.ContentType)
         Assert.Contains("OpeningBal: 20,000.00 Dr" & vbCrLf, debtor.Html)
         Assert.Contains("ClosingBal: 15,000.00 Dr" & vbCrLf, debtor.Html)
+
+        ' User 8's client has no telephone number on record.
+        Dim other As New Browser(8)
+        other.PostBack("uxStatementExportFormat", "", "uxStatementExportFormat", "5")
+        Display(other, "2026-11-01", "2026-11-30")
+        other.Click("uxExport")
+        Assert.Equal("application/pdf", other.ContentType)
+        Assert.Contains("@telno: " & vbCrLf, other.Html)
     End Sub
 
     <Fact>

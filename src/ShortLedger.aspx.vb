@@ -7,7 +7,6 @@ Imports Pelravia.Framework
 Imports Pelravia.AppReporting
 Imports CrystalDecisions.CrystalReports
 Imports CrystalDecisions.ReportSource
-Imports AdDataAccessComponent
 Imports System.Collections.Generic
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
@@ -18,9 +17,6 @@ Imports System.Threading.Thread
 
 Public Class ShortLedger
     Inherits System.Web.UI.Page
-
-    Dim proxyAppGlo As New MelleLio.WsHelpDesk.Proxy.AppGlobalClient
-
 
     Protected WithEvents vldSummary As System.Web.UI.WebControls.ValidationSummary
     Protected WithEvents uxaccountdetailsGV As System.Web.UI.WebControls.GridView
@@ -67,8 +63,7 @@ Public Class ShortLedger
     Private Sub LoadAccountDetails()
         Try
 
-            Dim dsAccountDetails As New DataSet
-            Dim dsAccount As New DataSet
+            Dim dsAccount As DataSet
             Dim proxyClient As New MelleLio.WsHelpDesk.Proxy.ClientClient
             dsAccount = proxyClient.GetAccountDetails(CInt(uxOrgElementIdHidden.Value), uxAccountIdHidden.Value)
             proxyClient.Close()
@@ -85,7 +80,6 @@ Public Class ShortLedger
                 End If
 
                 uxNameShortLedger.Text = dr("ClientName").ToString()
-                dr = Nothing
             End If
             Dim dsDetails As DataSet = Session("HelpDesk_AccountList")
             For Each drAccount As DataRow In dsDetails.Tables("account").Rows
@@ -199,7 +193,6 @@ Public Class ShortLedger
     End Sub
 
     Public Sub checked_changed()
-        Dim dsLedgercheck As New DataSet
         clearall()
         Dim hidField As HiddenField
         Dim i As Integer
@@ -213,7 +206,7 @@ Public Class ShortLedger
 
                 uxAccountIdHidden.Value = hidField.Value
                 uxOrgElementIdHidden.Value = hideOrgElementId.Value
-                ViewState("AccountId") = TryCast(uxaccountdetailsGV.Rows(i).Cells(0).FindControl("hidgridaccountId"), System.Web.UI.WebControls.HiddenField).Value
+                ViewState("AccountId") = hidField.Value
 
 
                 LoadAccountDetails()
@@ -224,13 +217,7 @@ Public Class ShortLedger
 
 #Region " Crystal Reports"
     Private Sub AccountStatementReport(ByVal dtAccDetails As DataTable, ByVal dataSourceLedgerReport As DataSet, ByVal exportFormat As Integer, Optional ByVal exportOption As String = "")
-        Dim Errmessage As String = Nothing
-
-        Dim AdOptions As New AdDataAccessOptions
-        Dim dicParameters As New Dictionary(Of String, Object)
-        Dim dsAddress As New DataSet
-        Dim dsAccount As New DataSet
-        Dim NEW_PATH As String
+        Dim dsAddress As DataSet
         Dim OP_BAL As String
         Dim CL_BAL As String
 
@@ -248,11 +235,7 @@ Public Class ShortLedger
                 .ReportBranchName = dtAccDetails.Rows(0)("BranchName")
                 .DataSet = dataSourceLedgerReport
 
-                If Not String.IsNullOrEmpty(Errmessage) Then
-                    Throw New ApplicationException(Errmessage)
-                End If
-                NEW_PATH = .App_Path & "ShortLedgerV1.rpt"
-                .ReportPath = NEW_PATH
+                .ReportPath = .App_Path & "ShortLedgerV1.rpt"
 
                 .ReportParameter.Add("FromDt", uxFromDate.Text)
                 .ReportParameter.Add("ToDt", uxToDate.Text)
@@ -311,9 +294,7 @@ Public Class ShortLedger
                     OP_BAL = FormatNumber(k) + " " + CRDR
 
                 Else
-                    Dim OPEN_BALANCE_Temp As String = "0.00"
-                    Dim CR_DR As String = "Cr"
-                    OP_BAL = FormatNumber(OPEN_BALANCE_Temp) + " " + CR_DR
+                    OP_BAL = FormatNumber("0.00") + " Cr"
 
                 End If
 
@@ -326,9 +307,7 @@ Public Class ShortLedger
                     CL_BAL = FormatNumber(k) + " " + CRDR
 
                 Else
-                    Dim CLOSE_BALANCE_Temp As String = "0.00"
-                    Dim CR_DR As String = "Cr"
-                    CL_BAL = FormatNumber(CLOSE_BALANCE_Temp) + " " + CR_DR
+                    CL_BAL = FormatNumber("0.00") + " Cr"
 
                 End If
 
@@ -341,8 +320,6 @@ Public Class ShortLedger
 
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
-            Finally
-                Dim count As Integer = 0
             End Try
         End With
     End Sub
@@ -351,7 +328,7 @@ Public Class ShortLedger
     Protected Sub uxCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxCancel.Click
         clearall()
         uxExport.Visible = False
-        uxFromDate.Text = CStr(Date.Parse(CStr(Now.Date)).AddDays(-10).Date)
+        uxFromDate.Text = CStr(Now.Date.AddDays(-10))
         uxToDate.Text = CStr(Now.Date)
         uxStatementExportFormat.SelectedIndex = 0
     End Sub

@@ -3,10 +3,6 @@
 ' in HelpDeskData.xml, which is built into the assembly.
 Namespace MelleLio.WsHelpDesk.Proxy
 
-    ''' <summary>Only constructed by the page.</summary>
-    Public Class AppGlobalClient
-    End Class
-
     Public Class AuthenticationClient
 
         ''' <summary>The user's accounts, as table "Account", each with its balance.</summary>

@@ -194,19 +194,19 @@ Public Class ShortLedger
 
     Public Sub checked_changed()
         clearall()
-        Dim hidField As HiddenField
+        Dim accountIdField As HiddenField
         Dim i As Integer
         Dim rdoButton As RadioButton
-        Dim hideOrgElementId As HiddenField
+        Dim orgElementIdField As HiddenField
         For i = 0 To uxaccountdetailsGV.Rows.Count - 1
             rdoButton = CType(uxaccountdetailsGV.Rows(i).Cells(0).FindControl("uxselectrdo"), RadioButton)
-            hidField = CType(uxaccountdetailsGV.Rows(i).Cells(0).FindControl("hidgridaccountId"), HiddenField)
-            hideOrgElementId = CType(uxaccountdetailsGV.Rows(i).Cells(0).FindControl("uxOrgElementIdHidden"), HiddenField)
+            accountIdField = CType(uxaccountdetailsGV.Rows(i).Cells(0).FindControl("hidgridaccountId"), HiddenField)
+            orgElementIdField = CType(uxaccountdetailsGV.Rows(i).Cells(0).FindControl("uxOrgElementIdHidden"), HiddenField)
             If rdoButton.Checked Then
 
-                uxAccountIdHidden.Value = hidField.Value
-                uxOrgElementIdHidden.Value = hideOrgElementId.Value
-                ViewState("AccountId") = hidField.Value
+                uxAccountIdHidden.Value = accountIdField.Value
+                uxOrgElementIdHidden.Value = orgElementIdField.Value
+                ViewState("AccountId") = accountIdField.Value
 
 
                 LoadAccountDetails()
@@ -218,8 +218,8 @@ Public Class ShortLedger
 #Region " Crystal Reports"
     Private Sub AccountStatementReport(ByVal dtAccDetails As DataTable, ByVal dataSourceLedgerReport As DataSet, ByVal exportFormat As Integer, Optional ByVal exportOption As String = "")
         Dim dsAddress As DataSet
-        Dim OP_BAL As String
-        Dim CL_BAL As String
+        Dim openingBalance As String
+        Dim closingBalance As String
 
         With Pelravia.Bank.SessionHelper.ReportAttributes
             Try
@@ -286,34 +286,34 @@ Public Class ShortLedger
                 End If
 
                 If dataSourceLedgerReport.Tables(0).Rows(0)("Closing Balance").ToString() <> "" Then
-                    Dim OPEN_BALANCE_Temp As String = dataSourceLedgerReport.Tables(0).Rows(0)("Closing Balance").ToString()
+                    Dim openingBalanceText As String = dataSourceLedgerReport.Tables(0).Rows(0)("Closing Balance").ToString()
 
-                    Dim strArray1() As String = OPEN_BALANCE_Temp.Split(" ")
-                    Dim k As String = strArray1(0)
-                    Dim CRDR As String = strArray1(1)
-                    OP_BAL = FormatNumber(k) + " " + CRDR
+                    Dim openingBalanceParts() As String = openingBalanceText.Split(" ")
+                    Dim amount As String = openingBalanceParts(0)
+                    Dim creditOrDebit As String = openingBalanceParts(1)
+                    openingBalance = FormatNumber(amount) + " " + creditOrDebit
 
                 Else
-                    OP_BAL = FormatNumber("0.00") + " Cr"
+                    openingBalance = FormatNumber("0.00") + " Cr"
 
                 End If
 
 
                 If dataSourceLedgerReport.Tables(0).Rows(dataSourceLedgerReport.Tables(0).Rows.Count - 1)("Closing Balance").ToString() <> "" Then
-                    Dim CLOSE_BALANCE_Temp As String = dataSourceLedgerReport.Tables(0).Rows(dataSourceLedgerReport.Tables(0).Rows.Count - 1)("Closing Balance").ToString()
-                    Dim strArray2() As String = CLOSE_BALANCE_Temp.Split(" ")
-                    Dim k As String = strArray2(0)
-                    Dim CRDR As String = strArray2(1)
-                    CL_BAL = FormatNumber(k) + " " + CRDR
+                    Dim closingBalanceText As String = dataSourceLedgerReport.Tables(0).Rows(dataSourceLedgerReport.Tables(0).Rows.Count - 1)("Closing Balance").ToString()
+                    Dim closingBalanceParts() As String = closingBalanceText.Split(" ")
+                    Dim amount As String = closingBalanceParts(0)
+                    Dim creditOrDebit As String = closingBalanceParts(1)
+                    closingBalance = FormatNumber(amount) + " " + creditOrDebit
 
                 Else
-                    CL_BAL = FormatNumber("0.00") + " Cr"
+                    closingBalance = FormatNumber("0.00") + " Cr"
 
                 End If
 
 
-                .ReportParameter.Add("OpeningBal", OP_BAL)
-                .ReportParameter.Add("ClosingBal", CL_BAL)
+                .ReportParameter.Add("OpeningBal", openingBalance)
+                .ReportParameter.Add("ClosingBal", closingBalance)
 
 
                 Response.Redirect(String.Format("CrystalViewer.aspx?format={0}&exportOption={1}", exportFormat.ToString(), exportOption))

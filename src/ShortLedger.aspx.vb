@@ -133,10 +133,10 @@ Public Class ShortLedger
             If (dsLedger.Tables.Count.Equals(0)) = False Then
                 Me.ViewState("Ledger") = dsLedger
                 Select Case uxStatementExportFormat.SelectedValue
-                    Case 5
+                    Case ExportFormatType.PortableDocFormat
                         uxExport.Text = "Save as PDF"
                         uxExport.Visible = True
-                    Case 4
+                    Case ExportFormatType.Excel
                         uxExport.Text = "Save as Excel"
                         uxExport.Visible = True
                     Case Else
@@ -189,7 +189,7 @@ Public Class ShortLedger
         uxShortLedgerGrid.PageIndex = e.NewPageIndex
         uxShortLedgerGrid.DataSource = ViewState("Ledger")
         uxShortLedgerGrid.DataBind()
-        uxExport.Visible = uxStatementExportFormat.SelectedValue = 4 Or uxStatementExportFormat.SelectedValue = 5
+        uxExport.Visible = uxStatementExportFormat.SelectedValue = ExportFormatType.Excel Or uxStatementExportFormat.SelectedValue = ExportFormatType.PortableDocFormat
     End Sub
 
     Public Sub checked_changed()
